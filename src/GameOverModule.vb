@@ -1,0 +1,35 @@
+Imports DxLibDLL
+Imports DxLibDLL.DX
+Module GameOverModule
+    ''' <summary>
+    ''' Returns 0 after the fade ends, or 1 on Escape or when message processing fails.
+    ''' </summary>
+    Public Function GameOver() As Integer
+        EMPlay(hSoundGameOverBGM, 3)
+        Dim vBright As Integer = 255
+        Dim vFade As Integer = 0
+        Do
+            EClear()
+            If vFade = 1 Then
+                ' The fade steps brightness down one level per frame, so about 255 frames.
+                vBright = vBright - 1
+                If vBright <= 0 Then
+                    GameOver = 0 : Exit Do
+                End If
+            End If
+            DxLibDLL.DX.SetDrawBright(vBright, vBright, vBright)
+            EDraw(160, 0, hGameOver, 0)
+            EFlip()
+            Dim vStick1 As Integer = EStick1(4097)
+            If (vStick1 And CBool(stConfig.WayShotButton) Or vStick1 And CBool(stConfig.LaserButton) Or vStick1 And CBool(stConfig.BombButton) Or vStick1 And CBool(PAD_INPUT_1)) <> 0 _
+            AndAlso vFade = 0 Then
+                vFade = 1
+            End If
+            If EProcMsg() = -1 Or EInKey(KEY_INPUT_ESCAPE) = 1 Then
+                GameOver = 1 : Exit Do
+            End If
+        Loop
+        ' The music is stopped on both exits.
+        EMStop(hSoundGameOverBGM)
+    End Function
+End Module
