@@ -144,12 +144,12 @@ Public Class Player
             If vGameCnt Mod 2 = 0 Then
                 modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, 1)
 
-                DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 255, 255), 1)
+                If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 255, 255), 1)
             End If
         Else
             modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, 1)
 
-            DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 0, 0), 1)
+            If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 0, 0), 1)
         End If
 
 
