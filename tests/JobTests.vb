@@ -67,7 +67,7 @@ Public Class JobTests
             Assert.Equal(Rgb(40, 40, 120), Pixel(300, 240))
             Assert.True(Shows(485, 30, "01400000"))
         Finally
-            DX.DxLib_End()
+            EEnd()
         End Try
     End Sub
 
@@ -227,12 +227,12 @@ Public Class JobTests
     <Fact>
     Public Sub Job13_GameOver_AButtonFadesOutBackToTheTitle()
         NewGame()
-        DX.DxLib_Init()
+        EInit()
         Try
             Hold(Keys.Z)
             Assert.Equal(0, GameOver())
         Finally
-            DX.DxLib_End()
+            EEnd()
         End Try
     End Sub
 
@@ -258,7 +258,7 @@ Public Class JobTests
             Assert.Equal(FormBorderStyle.None, GameWindow().FormBorderStyle)
             Assert.Equal(Screen.PrimaryScreen.Bounds, GameWindow().Bounds)
         Finally
-            DX.DxLib_End()
+            EEnd()
         End Try
         stConfig.Windowed = 1
         GlobalInit()
@@ -266,7 +266,7 @@ Public Class JobTests
             Assert.NotEqual(FormBorderStyle.None, GameWindow().FormBorderStyle)
             Assert.Equal(FormWindowState.Normal, GameWindow().WindowState)
         Finally
-            DX.DxLib_End()
+            EEnd()
         End Try
     End Sub
 
@@ -282,7 +282,7 @@ Public Class JobTests
             GameWindow().Close()
             Assert.Equal(1, Title())
         Finally
-            DX.DxLib_End()
+            EEnd()
         End Try
     End Sub
 
