@@ -21,7 +21,7 @@ Module GameOverModule
             EDraw(160, 0, hGameOver, 0)
             EFlip()
             Dim vStick1 As Integer = EStick1(4097)
-            If (vStick1 And CBool(stConfig.WayShotButton) Or vStick1 And CBool(stConfig.LaserButton) Or vStick1 And CBool(stConfig.BombButton) Or vStick1 And CBool(PAD_INPUT_1)) <> 0 _
+            If (vStick1 And stConfig.WayShotButton Or vStick1 And stConfig.LaserButton Or vStick1 And stConfig.BombButton Or vStick1 And PAD_INPUT_1) <> 0 _
             AndAlso vFade = 0 Then
                 vFade = 1
             End If

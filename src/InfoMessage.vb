@@ -30,6 +30,8 @@ Public Class InfoMessage
         If fBright <= 0 Then
             fBright = 0
             fOff = 1
+            ' The message is released after this last draw, so its font goes with it.
+            DeleteFontToHandle(vHFont)
         End If
     End Sub
 

@@ -18,6 +18,10 @@ Module InitModule
     End Sub
 
     Public Sub LoadImage()
+        ' Every game over comes back here, so the last round's handles are freed before loading.
+        InitGraph()
+        InitSoundMem()
+
         hTitle = ELoad("m\title.bmp")
         hGameOver = ELoad("m\gameover.bmp")
         hPlayer = ELoad("m\Fighter.bmp")

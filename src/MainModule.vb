@@ -38,11 +38,11 @@ Module MainModule
                 Case 100
                     If Title() = 1 Then
                         vFunc = 400
+                    Else
+                        EMPlay(hSoundBGM, DX_PLAYTYPE_LOOP)
+
+                        vFunc = 200
                     End If
-
-                    EMPlay(hSoundBGM, DX_PLAYTYPE_LOOP)
-
-                    vFunc = 200
 
                 Case 200
                     If Not (oPlayer Is Nothing) Then
@@ -84,9 +84,9 @@ Module MainModule
 
                     If GameOver() = 1 Then
                         vFunc = 400
+                    Else
+                        vFunc = 0
                     End If
-
-                    vFunc = 0
 
                 Case 400
                     Exit While

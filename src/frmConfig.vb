@@ -74,10 +74,10 @@ Public Class frmConfig
             stConfig.Windowed = 0
         End If
 
-        ' Each list needs a selection, because index -1 is outside aConfigValue.
-        stConfig.WayShotButton = aConfigValue(cboShot.SelectedIndex)
-        stConfig.LaserButton = aConfigValue(cboLaser.SelectedIndex)
-        stConfig.BombButton = aConfigValue(cboBomb.SelectedIndex)
+        ' A list with no selection keeps its previous value, because index -1 is outside aConfigValue.
+        If cboShot.SelectedIndex <> -1 Then stConfig.WayShotButton = aConfigValue(cboShot.SelectedIndex)
+        If cboLaser.SelectedIndex <> -1 Then stConfig.LaserButton = aConfigValue(cboLaser.SelectedIndex)
+        If cboBomb.SelectedIndex <> -1 Then stConfig.BombButton = aConfigValue(cboBomb.SelectedIndex)
 
         ' Only OK changes stConfig and writes the file, so Cancel leaves both untouched.
         WriteIni()

@@ -186,7 +186,7 @@ Module modEasyDxlib
     ''' angles must round first, because the parameter is Integer.
     ''' </summary>
     Function Radian(inAngle As Integer) As Double
-        Const RADIAN_CONST As Double = 0.01745316666666667
+        Const RADIAN_CONST As Double = Math.PI / 180
         Dim vRadian = RADIAN_CONST * inAngle
 
         Return vRadian

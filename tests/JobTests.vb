@@ -51,6 +51,16 @@ Public Class JobTests
             Assert.Equal(1, stConfig.Atari)
             Assert.Equal(0, stConfig.Windowed)
             Assert.Equal({2048, 16, 128}, {stConfig.WayShotButton, stConfig.LaserButton, stConfig.BombButton})
+
+            ' A stored button that is not among the eight leaves its list empty, and OK still saves.
+            stConfig.WayShotButton = 0
+            Using vForm As New frmConfig
+                vForm.Show()
+                vForm.chkAtari.Checked = False
+                vForm.btnOK.PerformClick()
+            End Using
+            readIni()
+            Assert.Equal({0, 0}, {stConfig.Atari, stConfig.WayShotButton})
         Finally
             IO.File.Delete(IniPath)
         End Try
