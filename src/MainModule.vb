@@ -2,19 +2,15 @@ Imports DxLibDLL.DX
 
 Module MainModule
     ''' <summary>
-    ''' A state machine: 0 loads and initialises, 100 shows the title, 200 plays, 300 shows game
-    ''' over, and 400 quits.
+    ''' A state machine on vFunc: FUNC_INIT loads and initialises, FUNC_TITLE shows the title,
+    ''' FUNC_MAIN plays, FUNC_GAMEOVER shows game over, and FUNC_QUIT quits.
     ''' </summary>
     Public Sub Main()
-        ' This local only holds the current state. It is separate from the module-level vLoop that
-        ' HitCheckMain reads.
-        Dim vLoop As Integer
-
         Form1.Hide()
 
         GlobalInit()
 
-        vFunc = 0
+        vFunc = FUNC_INIT
         ' The hi-score starts at 1400000 on every run and is not written to the settings file.
         vHiscore = 1400000
 
@@ -25,26 +21,24 @@ Module MainModule
                 Exit While
             End If
 
-            vLoop = vFunc
-
-            Select Case vLoop
-                Case 0
+            Select Case vFunc
+                Case FUNC_INIT
                     LoadImage()
 
                     PlayInit()
 
-                    vFunc = 100
+                    vFunc = FUNC_TITLE
 
-                Case 100
+                Case FUNC_TITLE
                     If Title() = 1 Then
-                        vFunc = 400
+                        vFunc = FUNC_QUIT
                     Else
                         EMPlay(hSoundBGM, DX_PLAYTYPE_LOOP)
 
-                        vFunc = 200
+                        vFunc = FUNC_MAIN
                     End If
 
-                Case 200
+                Case FUNC_MAIN
                     If Not (oPlayer Is Nothing) Then
                         oPlayer.Move()
                     End If
@@ -75,20 +69,20 @@ Module MainModule
                     If vParticleCnt > 0 Then
                         vParticleCnt = vParticleCnt - 1
                         If vParticleCnt <= 0 Then
-                            vFunc = 300
+                            vFunc = FUNC_GAMEOVER
                         End If
                     End If
 
-                Case 300
+                Case FUNC_GAMEOVER
                     EMStop(hSoundBGM)
 
                     If GameOver() = 1 Then
-                        vFunc = 400
+                        vFunc = FUNC_QUIT
                     Else
-                        vFunc = 0
+                        vFunc = FUNC_INIT
                     End If
 
-                Case 400
+                Case FUNC_QUIT
                     Exit While
 
             End Select
