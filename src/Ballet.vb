@@ -47,7 +47,7 @@ Public Class Ballet
         ' Drawn only while wholly inside the field, x 160 to 480 and y 0 to 480, but it keeps
         ' moving while partly outside.
         If fX >= 160 And fX + fW <= 480 And fY >= 0 And fY + fH <= 480 Then
-            EDraw(fX, fY, hBallet(fType), 1)
+            EDraw(fX, fY, hBallet(fType), DTRUE)
         End If
     End Sub
 

@@ -13,7 +13,7 @@ Public Class BombEffect
     Public Sub New()
 
         'サウンド
-        EMPlay(hSoundBomb, 1)
+        EMPlay(hSoundBomb, DX.DX_PLAYTYPE_BACK)
 
         fX = 320
         fY = 240
@@ -26,7 +26,7 @@ Public Class BombEffect
     Public Sub Draw()
         Dim i As Integer
 
-        DX.DrawCircle(fX, fY, fRadius / 10, DX.GetColor(255, 0, 0), 1)
+        DX.DrawCircle(fX, fY, fRadius / 10, DX.GetColor(255, 0, 0), DTRUE)
 
         'すべての弾を消去
         For i = 0 To 499
@@ -49,7 +49,7 @@ Public Class BombEffect
                         Dim vScoreT As Integer
 
                         '破壊音
-                        EMPlay(hSoundBreak, 1)
+                        EMPlay(hSoundBreak, DX.DX_PLAYTYPE_BACK)
 
                         Entry_Particle(oEnemy(i).X, oEnemy(i).Y)
 

@@ -109,8 +109,8 @@ Module DrawModule
 
         ' Two copies of the background are placed one repeat length apart so the seam is always
         ' covered. For example, vScrollY 2000 gives y offsets -1274 and 363.
-        EDraw(160, 0 + vScrollY Mod vScrollY1 - vScrollY1, hBack(vStage), 0)
-        EDraw(160, 0 + vScrollY Mod vScrollY1, hBack(vStage), 0)
+        EDraw(160, 0 + vScrollY Mod vScrollY1 - vScrollY1, hBack(vStage), DFALSE)
+        EDraw(160, 0 + vScrollY Mod vScrollY1, hBack(vStage), DFALSE)
 
 
     End Sub

@@ -165,7 +165,7 @@ Public Class Enemy
     End Sub
 
     Public Sub Draw()
-        EDraw(fX, fY, vHandle, 1)
+        EDraw(fX, fY, vHandle, DTRUE)
     End Sub
 
     Public Sub Damage(ByVal pDamage As Integer)

@@ -5,7 +5,7 @@ Module GameOverModule
     ''' Returns 0 after the fade ends, or 1 on Escape or when message processing fails.
     ''' </summary>
     Public Function GameOver() As Integer
-        EMPlay(hSoundGameOverBGM, 3)
+        EMPlay(hSoundGameOverBGM, DX_PLAYTYPE_LOOP)
         Dim vBright As Integer = 255
         Dim vFade As Integer = 0
         Do
@@ -18,9 +18,9 @@ Module GameOverModule
                 End If
             End If
             DxLibDLL.DX.SetDrawBright(vBright, vBright, vBright)
-            EDraw(160, 0, hGameOver, 0)
+            EDraw(160, 0, hGameOver, DFALSE)
             EFlip()
-            Dim vStick1 As Integer = EStick1(4097)
+            Dim vStick1 As Integer = EStick1(DX_INPUT_KEY_PAD1)
             If (vStick1 And stConfig.WayShotButton Or vStick1 And stConfig.LaserButton Or vStick1 And stConfig.BombButton Or vStick1 And PAD_INPUT_1) <> 0 _
             AndAlso vFade = 0 Then
                 vFade = 1

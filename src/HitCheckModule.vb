@@ -23,7 +23,7 @@ Module HitCheckModule
 
                             vShotDown = vShotDown + 1
 
-                            EMPlay(hSoundBreak, 1)
+                            EMPlay(hSoundBreak, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                             Entry_Particle(oEnemy(vCntE).X, oEnemy(vCntE).Y)
 
                             ' EnemyType 1 is worth 50 times the rate and adds a bomb, capped at 5.
@@ -119,13 +119,13 @@ Module HitCheckModule
                     ' After the player is destroyed, vParticleCnt gives 122 frames before the main
                     ' loop moves to game over. The loop exits because oPlayer is now Nothing.
                     If oPlayer.Over = 1 Then
-                        EMPlay(hSoundBreak, 1)
+                        EMPlay(hSoundBreak, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                         Entry_Particle(oPlayer.X, oPlayer.Y)
                         vParticleCnt = 122
                         oPlayer = Nothing
                         Exit For
                     Else
-                        EMPlay(hSoundShock, 1)
+                        EMPlay(hSoundShock, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                         ' The bullet is removed so it cannot hit again on the next frame.
                         oBallet(vCntE) = Nothing
                     End If
@@ -149,13 +149,13 @@ Module HitCheckModule
                     End If
 
                     If oPlayer.Over = 1 Then
-                        EMPlay(hSoundBreak, 1)
+                        EMPlay(hSoundBreak, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                         Entry_Particle(oPlayer.X, oPlayer.Y)
                         vParticleCnt = 122
                         oPlayer = Nothing
                         Exit For
                     Else
-                        EMPlay(hSoundShock, 1)
+                        EMPlay(hSoundShock, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                         oEnemy(vCntE) = Nothing
                     End If
                 End If

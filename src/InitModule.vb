@@ -106,7 +106,7 @@ Module InitModule
 
         Do While (True)
             EClear()
-            EDraw(160, 0, hTitle, 0)
+            EDraw(160, 0, hTitle, DFALSE)
             DrawScore()
             vKey = EStick1(DX_INPUT_KEY_PAD1)
             EFlip()

@@ -50,7 +50,7 @@ Public Class Particle
     End Sub
 
     Sub Draw()
-         DxLibDLL.DX.DrawBox(CInt(fX / 100), CInt(fY / 100), CInt(fX / 100 + 5), CInt(fY / 100 + 5), DxLibDLL.DX.GetColor(fBright, fBright, fBright), 1)
+         DxLibDLL.DX.DrawBox(CInt(fX / 100), CInt(fY / 100), CInt(fX / 100 + 5), CInt(fY / 100 + 5), DxLibDLL.DX.GetColor(fBright, fBright, fBright), DTRUE)
     End Sub
 
     ''' <summary>

@@ -75,7 +75,7 @@ Public Class Player
             ' first shot of a new press comes 1 to 5 frames later.
             If vShotCnt Mod 5 = 0 Then
                 'ショット発射
-                modEasyDxlib.EMPlay(hSoundShot, 1)
+                modEasyDxlib.EMPlay(hSoundShot, DX.DX_PLAYTYPE_BACK)
                 ShotModule.Shot_Enter(ARM_3WAY)
             End If
 
@@ -89,7 +89,7 @@ Public Class Player
             ' Only one laser may be in flight, and energy must be full. Firing drains energy to 0,
             ' and Charge refills it.
             If ShotModule.OnLaser() = 0 And fEnergy >= 1000 Then
-                modEasyDxlib.EMPlay(hSoundLaser, 1)
+                modEasyDxlib.EMPlay(hSoundLaser, DX.DX_PLAYTYPE_BACK)
                 ShotModule.Shot_Enter(ARM_LASER)
                 vCharge = 1
                 fEnergy = 0
@@ -142,14 +142,14 @@ Public Class Player
         If fMuteki > 0 Then
             ' Skips drawing on odd frames, so the ship blinks while invulnerable.
             If vGameCnt Mod 2 = 0 Then
-                modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, 1)
+                modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, DTRUE)
 
-                If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 255, 255), 1)
+                If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 255, 255), DTRUE)
             End If
         Else
-            modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, 1)
+            modEasyDxlib.EDraw(CInt(fX), CInt(fY), fHandle, DTRUE)
 
-            If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 0, 0), 1)
+            If stConfig.Atari = 1 Then DxLibDLL.DX.DrawBox(CInt(vX1), CInt(vY1), CInt(vX2), CInt(vY2), DxLibDLL.DX.GetColor(255, 0, 0), DTRUE)
         End If
 
 
@@ -164,7 +164,7 @@ Public Class Player
         fEnergy += pPts
 
         If fEnergy >= 1000 Then
-            modEasyDxlib.EMPlay(hSoundFullCharge, 1)
+            modEasyDxlib.EMPlay(hSoundFullCharge, DX.DX_PLAYTYPE_BACK)
             fEnergy = 1000
         End If
 

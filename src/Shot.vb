@@ -46,7 +46,7 @@ Public Class Shot
 
     Sub Draw()
 
-        modEasyDxlib.EDraw(CInt(fX), CInt(fY), hShot(fType), 1)
+        modEasyDxlib.EDraw(CInt(fX), CInt(fY), hShot(fType), DTRUE)
 
     End Sub
 
