@@ -46,7 +46,7 @@ Public Class Ballet
     Public Sub Draw()
         ' Drawn only while wholly inside the field, x 160 to 480 and y 0 to 480, but it keeps
         ' moving while partly outside.
-        If fX >= 160 And fX + fW <= 480 And fY >= 0 And fY + fH <= 480 Then
+        If fX >= SC_X And fX + fW <= SC_X + SC_W And fY >= SC_Y And fY + fH <= SC_Y + SC_H Then
             EDraw(fX, fY, hBallet(fType), DTRUE)
         End If
     End Sub
@@ -71,7 +71,7 @@ Public Class Ballet
         vCnt = vCnt + 1
 
         '画面外判定
-        If fX < 160 - vWidth Or fX > 640 + vWidth Or fY < 0 - vHeight Or fY > 480 + vHeight Then
+        If fX < SC_X - vWidth Or fX > 640 + vWidth Or fY < SC_Y - vHeight Or fY > SC_Y + SC_H + vHeight Then
             fOut = 1
         End If
 

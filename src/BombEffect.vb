@@ -39,7 +39,7 @@ Public Class BombEffect
             If oEnemy(i) IsNot Nothing Then
                 ' Only enemies wholly inside the field are hit. 999 damage is more than any HP in
                 ' the Enemy table (5 or 40), so each one dies at once.
-                If (oEnemy(i).X >= 160) And (oEnemy(i).X + oEnemy(i).W <= 480) And (oEnemy(i).Y >= 0) And (oEnemy(i).Y + oEnemy(i).H <= 480) Then
+                If (oEnemy(i).X >= SC_X) And (oEnemy(i).X + oEnemy(i).W <= SC_X + SC_W) And (oEnemy(i).Y >= SC_Y) And (oEnemy(i).Y + oEnemy(i).H <= SC_Y + SC_H) Then
 
                     'ダメージ適用
                     oEnemy(i).Damage(999)
@@ -54,7 +54,7 @@ Public Class BombEffect
                         Entry_Particle(oEnemy(i).X, oEnemy(i).Y)
 
                         'エネルギー追加
-                        If oEnemy(i).EnemyType = 0 Then
+                        If oEnemy(i).EnemyType = ENEMY_ZAKO Then
                             vScoreT = 10
                         Else
                             vScoreT = 50

@@ -52,7 +52,7 @@ Module DrawModule
                 H = oEnemy(i).H
                 ' Enemies are drawn only when the left edge is at 160 or more, the right edge at
                 ' 480 or less and the top at 0 or more.
-                If (X >= 160) And (X + W <= 480) And (Y >= 0) And (Y + H <= 480 + 160) Then
+                If (X >= SC_X) And (X + W <= SC_X + SC_W) And (Y >= SC_Y) And (Y + H <= SC_Y + SC_H + 160) Then
                     oEnemy(i).Draw()
                 End If
             End If
@@ -75,7 +75,7 @@ Module DrawModule
                 Y = oShot(i).Y
                 W = oShot(i).W
                 H = oShot(i).H
-                If (X >= 160) And (X + W <= 480) And (Y >= 0) And (Y + H <= 480 + 160) Then
+                If (X >= SC_X) And (X + W <= SC_X + SC_W) And (Y >= SC_Y) And (Y + H <= SC_Y + SC_H + 160) Then
                     oShot(i).Draw()
                 End If
             End If
@@ -109,8 +109,8 @@ Module DrawModule
 
         ' Two copies of the background are placed one repeat length apart so the seam is always
         ' covered. For example, vScrollY 2000 gives y offsets -1274 and 363.
-        EDraw(160, 0 + vScrollY Mod vScrollY1 - vScrollY1, hBack(vStage), DFALSE)
-        EDraw(160, 0 + vScrollY Mod vScrollY1, hBack(vStage), DFALSE)
+        EDraw(SC_X, SC_Y + vScrollY Mod vScrollY1 - vScrollY1, hBack(vStage), DFALSE)
+        EDraw(SC_X, SC_Y + vScrollY Mod vScrollY1, hBack(vStage), DFALSE)
 
 
     End Sub
@@ -234,25 +234,25 @@ Module DrawModule
         ' shown.
         vID = SearchMessageID()
         vMsg = "PHASE" & Str(vStage + 1) & " CLEAR!"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt, 25)
         End If
 
         vID = SearchMessageID()
         vMsg = "HIT-RATE:" & vDuS & "%"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt + vYoho * 1, 14)
         End If
 
         vID = SearchMessageID()
         vMsg = "SHOTDOWN-BOUNS:" & Str(vBounsSD) & " pts"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt + vYoho * 2, 14)
         End If
 
         vID = SearchMessageID()
         vMsg = "SHIELD-BOUNS:" & Str(oPlayer.Shield) & "x 50000 =" & Str(vBounsHD) & "pts!"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt + vYoho * 3, 14)
         End If
 
@@ -266,13 +266,13 @@ Module DrawModule
 
         vID = SearchMessageID()
         vMsg = "LET'S RUSHING INTO PHASE" & Str(vStage + 1) & "!"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt + vYoho * 4, 14)
         End If
 
         vID = SearchMessageID()
         vMsg = "GOOD LUCK!"
-        If vID <> -1 Then
+        If vID <> NOT_FIND Then
             oMessage(vID) = New InfoMessage(vMsg, 320, vCnt + vYoho * 5, 14)
         End If
 
@@ -305,11 +305,11 @@ Module DrawModule
 
     'インフォメーション配列IDの検索
     Public Function SearchMessageID() As Integer
-        ' Returns the first free message slot, or -1 when all ten are in use.
+        ' Returns the first free message slot, or NOT_FIND when all ten are in use.
         Dim i As Integer
         Dim vID As Integer
 
-        vID = -1
+        vID = NOT_FIND
         For i = 0 To 9
             If oMessage(i) Is Nothing Then
                 vID = i

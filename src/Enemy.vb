@@ -77,7 +77,7 @@ Public Class Enemy
         vCnt = vCnt + 1
 
         '指定時間になったら撃つ
-        If fX >= 160 And fX + fW <= 480 And fY >= 0 And fY + fH <= 480 Then
+        If fX >= SC_X And fX + fW <= SC_X + SC_W And fY >= SC_Y And fY + fH <= SC_Y + SC_H Then
             Select Case fType
                 Case 0 To 2
                     If vCnt = fShotTime And fCanShot = 1 Then
@@ -92,7 +92,7 @@ Public Class Enemy
 
         ' Out is set only past 120 pixels beyond any edge, so enemies up to that far outside are
         ' kept.
-        If fX < 0 + 160 - 120 Or fX + fW > 480 + 120 Or fY < 0 - 120 Or fY + fH > 480 + 120 Then
+        If fX < SC_X - 120 Or fX + fW > SC_X + SC_W + 120 Or fY < SC_Y - 120 Or fY + fH > SC_Y + SC_H + 120 Then
             fOut = 1
         End If
 
@@ -100,7 +100,7 @@ Public Class Enemy
 
     Sub MoveSub_1()
         fVX = 0
-        fVY = 4
+        fVY = ENEMY_SPEED
     End Sub
 
 
@@ -109,32 +109,32 @@ Public Class Enemy
         ' step happens on an exact count.
         If vCnt = 0 Then
             fVX = 0
-            fVY = 4
+            fVY = ENEMY_SPEED
         End If
         If vCnt = fMoveTime Then
             ' GetRand(1) yields 0 or 1, which picks right or left.
             If DX.GetRand(1) = 0 Then
-                fVX = 4
+                fVX = ENEMY_SPEED
             Else
-                fVX = -4
+                fVX = -ENEMY_SPEED
             End If
-            fVY = 4
+            fVY = ENEMY_SPEED
         End If
     End Sub
 
     Sub MoveSub_3()
         If vCnt = 0 Then
             fVX = 0
-            fVY = 4
+            fVY = ENEMY_SPEED
         End If
         If vCnt = fMoveTime Then
             If DX.GetRand(1) = 0 Then
-                fVX = 4
+                fVX = ENEMY_SPEED
             Else
-                fVX = -4
+                fVX = -ENEMY_SPEED
             End If
             ' Unlike type 1, this one turns diagonally back upward.
-            fVY = -4
+            fVY = -ENEMY_SPEED
         End If
     End Sub
 
@@ -150,11 +150,11 @@ Public Class Enemy
         End If
         If vCnt = fMoveTime + fWaitTime Then
             If DX.GetRand(1) = 0 Then
-                fVX = 4
+                fVX = ENEMY_SPEED
             Else
-                fVX = -4
+                fVX = -ENEMY_SPEED
             End If
-            fVY = -4
+            fVY = -ENEMY_SPEED
         End If
     End Sub
 
@@ -183,13 +183,13 @@ Public Class Enemy
         End If
 
         '画面範囲外なら何もしない
-        If fX < 160 Or fX > 480 Or fY < 0 Or fY > 480 Then
+        If fX < SC_X Or fX > SC_X + SC_W Or fY < SC_Y Or fY > SC_Y + SC_H Then
             Exit Sub
         End If
 
         '設置場所がFullであれば、設置を中断
         vBalletID = SearchBalletID()
-        If vBalletID <> -1 Then
+        If vBalletID <> NOT_FIND Then
             oBallet(vBalletID) = New Ballet(fX + fW / 2, fY + fH)
         End If
 
@@ -221,11 +221,11 @@ Public Class Enemy
 
     Public ReadOnly Property EnemyType()
         Get
-            ' A bomb scores type 0 as 10 points and type 1 as 50.
+            ' Types 0 to 2 are ENEMY_ZAKO and 3 to 4 ENEMY_BIG, which a bomb scores as 10 and 50.
             If fType <= 2 Then
-                Return (0)
+                Return (ENEMY_ZAKO)
             Else
-                Return (1)
+                Return (ENEMY_BIG)
             End If
         End Get
     End Property

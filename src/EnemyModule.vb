@@ -3,7 +3,7 @@ Imports DxLibDLL.DX
 Module EnemyModule
     Public Sub EnemyMain()
         ' Waves spawn every 20 frames from count 200 to 3500 inclusive, so 166 waves.
-        If vGameCnt >= 200 And vGameCnt <= 3500 And vGameCnt Mod 20 = 0 Then
+        If vGameCnt >= 200 And vGameCnt <= 3500 And vGameCnt Mod ENEMY_POP = 0 Then
             EnemyEntry()
         End If
         For a As Integer = 0 To 499
@@ -45,16 +45,16 @@ Module EnemyModule
             id = SearchID()
             ' When all 500 slots are full, the enemy is dropped but vEntry has already been
             ' counted.
-            If id <> -1 Then
-                oEnemy(id) = New Enemy(tp, 160 + GetRand(260), -100, col)
+            If id <> NOT_FIND Then
+                oEnemy(id) = New Enemy(tp, SC_X + GetRand(260), -100, col)
             End If
         Next
     End Sub
     ''' <summary>
-    ''' Returns the lowest free slot, or -1 when all 500 are in use.
+    ''' Returns the lowest free slot, or NOT_FIND when all 500 are in use.
     ''' </summary>
     Function SearchID() As Integer
-        Dim id As Integer = -1
+        Dim id As Integer = NOT_FIND
         For a As Integer = 0 To 499
             If oEnemy(a) Is Nothing Then
                 id = a
@@ -64,7 +64,7 @@ Module EnemyModule
         Return id
     End Function
     Function SearchBalletID() As Integer
-        Dim id As Integer = -1
+        Dim id As Integer = NOT_FIND
         For a As Integer = 0 To 499
             If oBallet(a) Is Nothing Then
                 id = a

@@ -18,7 +18,7 @@ Module GameOverModule
                 End If
             End If
             DxLibDLL.DX.SetDrawBright(vBright, vBright, vBright)
-            EDraw(160, 0, hGameOver, DFALSE)
+            EDraw(SC_X, SC_Y, hGameOver, DFALSE)
             EFlip()
             Dim vStick1 As Integer = EStick1(DX_INPUT_KEY_PAD1)
             If (vStick1 And stConfig.WayShotButton Or vStick1 And stConfig.LaserButton Or vStick1 And stConfig.BombButton Or vStick1 And PAD_INPUT_1) <> 0 _

@@ -26,9 +26,9 @@ Module HitCheckModule
                             EMPlay(hSoundBreak, DxLibDLL.DX.DX_PLAYTYPE_BACK)
                             Entry_Particle(oEnemy(vCntE).X, oEnemy(vCntE).Y)
 
-                            ' EnemyType 1 is worth 50 times the rate and adds a bomb, capped at 5.
-                            ' Every other type is worth 10 times the rate.
-                            If oEnemy(vCntE).EnemyType = 1 Then
+                            ' ENEMY_BIG is worth 50 times the rate and adds a bomb, capped at 5.
+                            ' ENEMY_ZAKO is worth 10 times the rate.
+                            If oEnemy(vCntE).EnemyType = ENEMY_BIG Then
                                 vScore = vScore + (50 * vRate)
                                 ' Score is capped at 99999999, and the hi-score follows it at
                                 ' once.
@@ -54,7 +54,7 @@ Module HitCheckModule
                                     If vRate > 256 Then
                                         vRate = 256
                                     End If
-                                    vHit = 5
+                                    vHit = RATE_CHANGE
                                 End If
                             Else
                                 vScore = vScore + (10 * vRate)
@@ -71,7 +71,7 @@ Module HitCheckModule
                                     If vRate > 256 Then
                                         vRate = 256
                                     End If
-                                    vHit = 5
+                                    vHit = RATE_CHANGE
                                 End If
                             End If
 
@@ -92,10 +92,10 @@ Module HitCheckModule
 
                         End If
 
-                        ' ShotType 0 is used up by its first hit, even when the enemy survives.
-                        ' Exit For keeps the cleared slot from being read again. Other types keep
-                        ' going and can hit several enemies in one frame.
-                        If oShot(vCntA).ShotType = 0 Then
+                        ' A SHOT_NORMAL shot is used up by its first hit, even when the enemy
+                        ' survives. Exit For keeps the cleared slot from being read again. The laser
+                        ' keeps going and can hit several enemies in one frame.
+                        If oShot(vCntA).ShotType = SHOT_NORMAL Then
                             oShot(vCntA) = Nothing
                             Exit For
                         End If
@@ -141,8 +141,8 @@ Module HitCheckModule
                     If vRate < 1 Then
                         vRate = 1
                     End If
-                    If oEnemy(vCntE).EnemyType = 1 Then
-                        ' Touching an EnemyType 1 enemy does 99 damage, other enemies do 1.
+                    If oEnemy(vCntE).EnemyType = ENEMY_BIG Then
+                        ' Touching an ENEMY_BIG enemy does 99 damage, other enemies do 1.
                         oPlayer.Damage(99)
                     Else
                         oPlayer.Damage(1)

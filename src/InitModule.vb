@@ -86,7 +86,7 @@ Module InitModule
         vRate = 1
         vScore = 0
         vEscape = 2
-        vHit = 5
+        vHit = RATE_CHANGE
         vEntry = 0
         vShotDown = 0
         vLoop = 1
@@ -106,7 +106,7 @@ Module InitModule
 
         Do While (True)
             EClear()
-            EDraw(160, 0, hTitle, DFALSE)
+            EDraw(SC_X, SC_Y, hTitle, DFALSE)
             DrawScore()
             vKey = EStick1(DX_INPUT_KEY_PAD1)
             EFlip()

@@ -42,8 +42,8 @@ Public Class Particle
 
         ' The +5 is the box size. A particle is dropped once any part of it leaves x 160 to 480 or
         ' y 0 to 480.
-        If fX / 100 < 160 Or fX / 100 + 5 > 480 Then fErase = 1
-        If fY / 100 < 0 Or fY / 100 + 5 > 480 Then fErase = 1
+        If fX / 100 < SC_X Or fX / 100 + 5 > SC_X + SC_W Then fErase = 1
+        If fY / 100 < SC_Y Or fY / 100 + 5 > SC_Y + SC_H Then fErase = 1
 
         If fBright < 0 Then fErase = 1
 

@@ -17,7 +17,7 @@ Module PaticleModule
 
         For i = 0 To vCnt
             vID = SearchParticleID()
-            If vID <> -1 Then
+            If vID <> NOT_FIND Then
                 oParticle(vID) = New Particle(pX, pY)
             End If
         Next
@@ -41,10 +41,10 @@ Module PaticleModule
     End Sub
 
     ''' <summary>
-    ''' Returns the first empty slot, or -1 when all 5000 are in use.
+    ''' Returns the first empty slot, or NOT_FIND when all 5000 are in use.
     ''' </summary>
     Public Function SearchParticleID() As Integer
-        Dim vRtn = -1
+        Dim vRtn = NOT_FIND
         For i = 0 To 4999
             If oParticle(i) Is Nothing Then
                 vRtn = i

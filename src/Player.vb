@@ -57,11 +57,11 @@ Public Class Player
 
 
         '方向キー
-        If vStick And DX.PAD_INPUT_UP Then vDist = -4
-        If vStick And DX.PAD_INPUT_DOWN Then vDist = 4
+        If vStick And DX.PAD_INPUT_UP Then vDist = -FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_DOWN Then vDist = FIGHTER_SPEED
 
-        If vStick And DX.PAD_INPUT_LEFT Then vAngle = -4
-        If vStick And DX.PAD_INPUT_RIGHT Then vAngle = 4
+        If vStick And DX.PAD_INPUT_LEFT Then vAngle = -FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_RIGHT Then vAngle = FIGHTER_SPEED
 
 
         ' The comparison vPush3DIR = 0 binds first and gives True (-1, all bits) or False (0). The
@@ -73,7 +73,7 @@ Public Class Player
             vShotCnt += 1
             ' One shot fires every 5th held frame. The counter is not reset on release, so the
             ' first shot of a new press comes 1 to 5 frames later.
-            If vShotCnt Mod 5 = 0 Then
+            If vShotCnt Mod SHOT_RAPID = 0 Then
                 'ショット発射
                 modEasyDxlib.EMPlay(hSoundShot, DX.DX_PLAYTYPE_BACK)
                 ShotModule.Shot_Enter(ARM_3WAY)
@@ -115,10 +115,10 @@ Public Class Player
         fY += vDist
 
         ' Clamps the ship to the play area, x 160 to 480 and y 0 to 480, after the move.
-        If fX < 160 Then fX = 160
-        If fX + fW > 480 Then fX = 480 - fW
-        If fY < 0 Then fY = 0
-        If fY + fH > 480 Then fY = 480 - fH
+        If fX < SC_X Then fX = SC_X
+        If fX + fW > SC_X + SC_W Then fX = SC_X + SC_W - fW
+        If fY < SC_Y Then fY = SC_Y
+        If fY + fH > SC_Y + SC_H Then fY = SC_Y + SC_H - fH
 
     End Sub
 

@@ -31,7 +31,7 @@ Module ShotModule
             Case ARM_3WAY
                 For i = 0 To 2
                     vID = CInt(SearchShotID())
-                    If vID <> -1 Then
+                    If vID <> NOT_FIND Then
                         ' All three spread shots start at the ship's top centre. A full array
                         ' simply drops the missing ones.
                         oShot(vID) = New Shot(SHOT_NORMAL, oPlayer.X + oPlayer.W / 2, oPlayer.Y, vX3DIR(i))
@@ -46,7 +46,7 @@ Module ShotModule
             Case ARM_3DIR
                 For i = 0 To 2
                     vID = CInt(SearchShotID())
-                    If vID <> -1 Then
+                    If vID <> NOT_FIND Then
                         ' Each direction starts from its own edge: left edge and right edge at
                         ' mid-height, and top centre for the upward shot.
                         oShot(vID) = New Shot(SHOT_NORMAL, X_3DIR(i), Y_3DIR(i), vY3DIR(i))
@@ -64,7 +64,7 @@ Module ShotModule
     ''' </summary>
     Public Function SearchShotID()
 
-        Dim vRtn As Integer = -1
+        Dim vRtn As Integer = NOT_FIND
         For i = 0 To 499
             If oShot(i) Is Nothing Then
                 vRtn = i

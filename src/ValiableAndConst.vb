@@ -94,8 +94,7 @@ Module ValiableAndConst
 
 
     ''' <summary>
-    ''' The play area is 320x480, starting at x 160. Player and Particle use the literals 160 and
-    ''' 480, so changing these constants does not move their limits.
+    ''' The play area is 320x480, starting at x 160.
     ''' </summary>
     Public Const SC_X = 160
     Public Const SC_Y = 0
