@@ -30,23 +30,23 @@ Module EnemyModule
         ' The loop runs aEntry(vStage) + 1 times, so a value of 0 still spawns one enemy.
         For a As Integer = 0 To aEntry(vStage)
             vEntry += 1
-            Dim col As Integer
-            Dim tp As Integer
-            Dim id As Integer
-            ' At counts 1500 and 3000 the wave uses type 3 or 4 with col 1. Otherwise it uses type
-            ' 0 to 2 and a col from aCanShot.
+            Dim vCanShot As Integer
+            Dim vType As Integer
+            Dim vID As Integer
+            ' At counts 1500 and 3000 the wave uses type 3 or 4 that shoots. Otherwise it uses type
+            ' 0 to 2 and a vCanShot from aCanShot.
             If vGameCnt Mod 1500 = 0 Then
-                tp = 3 + GetRand(1)
-                col = 1
+                vType = 3 + GetRand(1)
+                vCanShot = 1
             Else
-                tp = GetRand(2)
-                col = aCanShot(vStage, GetRand(9))
+                vType = GetRand(2)
+                vCanShot = aCanShot(vStage, GetRand(9))
             End If
-            id = SearchID()
+            vID = SearchID()
             ' When all 500 slots are full, the enemy is dropped but vEntry has already been
             ' counted.
-            If id <> NOT_FIND Then
-                oEnemy(id) = New Enemy(tp, SC_X + GetRand(260), -100, col)
+            If vID <> NOT_FIND Then
+                oEnemy(vID) = New Enemy(vType, SC_X + GetRand(260), -100, vCanShot)
             End If
         Next
     End Sub

@@ -204,13 +204,13 @@ Module HitCheckModule
 
         vShotRBX = oBallet(pBallet).X + oBallet(pBallet).W
         vShotRBY = oBallet(pBallet).Y + oBallet(pBallet).H
-        vPlayerRBX = oPlayer.X + (oPlayer.W / 2) - 3
-        vPlayerRBY = oPlayer.Y + (oPlayer.H / 2) - 3
-        vPlayerLUX = oPlayer.X + (oPlayer.W / 2) + 3
-        vPlayerLUY = oPlayer.Y + (oPlayer.H / 2) + 3
+        vPlayerLUX = oPlayer.X + (oPlayer.W / 2) - 3
+        vPlayerLUY = oPlayer.Y + (oPlayer.H / 2) - 3
+        vPlayerRBX = oPlayer.X + (oPlayer.W / 2) + 3
+        vPlayerRBY = oPlayer.Y + (oPlayer.H / 2) + 3
         vRet = 0
 
-        If oBallet(pBallet).X < vPlayerLUX And vShotRBX > vPlayerRBX And oBallet(pBallet).Y < vPlayerLUY And vShotRBY > vPlayerRBY Then
+        If oBallet(pBallet).X < vPlayerRBX And vShotRBX > vPlayerLUX And oBallet(pBallet).Y < vPlayerRBY And vShotRBY > vPlayerLUY Then
             vRet = 1
         End If
 
@@ -221,23 +221,23 @@ Module HitCheckModule
     ''' Uses the same 6 by 6 player hitbox against the enemy's full rectangle.
     ''' </summary>
     Public Function HitCheckEnemy(ByVal pEnemy As Integer) As Integer
-        Dim vShotRBX As Double
-        Dim vShotRBY As Double
+        Dim vEnemyRBX As Double
+        Dim vEnemyRBY As Double
         Dim vPlayerRBX As Double
         Dim vPlayerRBY As Double
         Dim vPlayerLUX As Double
         Dim vPlayerLUY As Double
         Dim vRet As Integer
 
-        vShotRBX = oEnemy(pEnemy).X + oEnemy(pEnemy).W
-        vShotRBY = oEnemy(pEnemy).Y + oEnemy(pEnemy).H
-        vPlayerRBX = oPlayer.X + (oPlayer.W / 2) - 3
-        vPlayerRBY = oPlayer.Y + (oPlayer.H / 2) - 3
-        vPlayerLUX = oPlayer.X + (oPlayer.W / 2) + 3
-        vPlayerLUY = oPlayer.Y + (oPlayer.H / 2) + 3
+        vEnemyRBX = oEnemy(pEnemy).X + oEnemy(pEnemy).W
+        vEnemyRBY = oEnemy(pEnemy).Y + oEnemy(pEnemy).H
+        vPlayerLUX = oPlayer.X + (oPlayer.W / 2) - 3
+        vPlayerLUY = oPlayer.Y + (oPlayer.H / 2) - 3
+        vPlayerRBX = oPlayer.X + (oPlayer.W / 2) + 3
+        vPlayerRBY = oPlayer.Y + (oPlayer.H / 2) + 3
         vRet = 0
 
-        If oEnemy(pEnemy).X < vPlayerLUX And vShotRBX > vPlayerRBX And oEnemy(pEnemy).Y < vPlayerLUY And vShotRBY > vPlayerRBY Then
+        If oEnemy(pEnemy).X < vPlayerRBX And vEnemyRBX > vPlayerLUX And oEnemy(pEnemy).Y < vPlayerRBY And vEnemyRBY > vPlayerLUY Then
             vRet = 1
         End If
 

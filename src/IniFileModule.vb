@@ -4,21 +4,21 @@ Module IniFileModule
     ''' </summary>
     Public Sub readIni()
         Const INISECTION As String = "DESTROY_ALL_THEM"
-        Dim ImyIniFileName As String
-        Dim localVar As EasyIni.EasyIni
+        Dim vFileName As String
+        Dim vIni As EasyIni.EasyIni
 
-        ImyIniFileName = System.Windows.Forms.Application.StartupPath
-        ImyIniFileName += "\DAT.ini"
-        localVar = New EasyIni.EasyIni(ImyIniFileName)
-        localVar.INIAppName = INISECTION
+        vFileName = System.Windows.Forms.Application.StartupPath
+        vFileName += "\DAT.ini"
+        vIni = New EasyIni.EasyIni(vFileName)
+        vIni.INIAppName = INISECTION
 
-        stConfig.Atari = localVar.EasyGetVal("ATARI")
-        stConfig.Windowed = localVar.EasyGetVal("WINDOWED")
-        stConfig.WayShotButton = localVar.EasyGetVal("3WAY")
-        stConfig.LaserButton = localVar.EasyGetVal("LASER")
-        stConfig.BombButton = localVar.EasyGetVal("BOMB")
+        stConfig.Atari = vIni.EasyGetVal("ATARI")
+        stConfig.Windowed = vIni.EasyGetVal("WINDOWED")
+        stConfig.WayShotButton = vIni.EasyGetVal("3WAY")
+        stConfig.LaserButton = vIni.EasyGetVal("LASER")
+        stConfig.BombButton = vIni.EasyGetVal("BOMB")
 
-        localVar = Nothing
+        vIni = Nothing
     End Sub
 
     ''' <summary>
@@ -26,34 +26,34 @@ Module IniFileModule
     ''' </summary>
     Public Sub WriteIni()
         Const INISECTION As String = "DESTROY_ALL_THEM"
-        Dim ImyIniFileName As String
-        Dim localVar As EasyIni.EasyIni
+        Dim vFileName As String
+        Dim vIni As EasyIni.EasyIni
 
-        ImyIniFileName = System.Windows.Forms.Application.StartupPath
-        ImyIniFileName += "\DAT.ini"
-        localVar = New EasyIni.EasyIni(ImyIniFileName)
-        localVar.INIAppName = INISECTION
+        vFileName = System.Windows.Forms.Application.StartupPath
+        vFileName += "\DAT.ini"
+        vIni = New EasyIni.EasyIni(vFileName)
+        vIni.INIAppName = INISECTION
 
-        localVar.EasySetVal("ATARI", stConfig.Atari)
-        localVar.EasySetVal("WINDOWED", stConfig.Windowed)
-        localVar.EasySetVal("3WAY", stConfig.WayShotButton)
-        localVar.EasySetVal("LASER", stConfig.LaserButton)
-        localVar.EasySetVal("BOMB", stConfig.BombButton)
+        vIni.EasySetVal("ATARI", stConfig.Atari)
+        vIni.EasySetVal("WINDOWED", stConfig.Windowed)
+        vIni.EasySetVal("3WAY", stConfig.WayShotButton)
+        vIni.EasySetVal("LASER", stConfig.LaserButton)
+        vIni.EasySetVal("BOMB", stConfig.BombButton)
     End Sub
 
     ''' <summary>
     ''' Returns 1 when DAT.ini exists beside the executable, else 0.
     ''' </summary>
     Public Function IniExists() As Integer
-        Dim FILENAME As String
+        Dim vFileName As String
         Dim vRet As Integer
 
         vRet = 0
 
-        FILENAME = System.Windows.Forms.Application.StartupPath
-        FILENAME += "\DAT.ini"
+        vFileName = System.Windows.Forms.Application.StartupPath
+        vFileName += "\DAT.ini"
 
-        If System.IO.File.Exists(FILENAME) Then
+        If System.IO.File.Exists(vFileName) Then
             vRet = 1
         End If
 

@@ -28,12 +28,12 @@ Public Class Player
         fX = pX
         fY = pY
 
-        Dim hght As Double
-        Dim wdth As Double
+        Dim vHeight As Double
+        Dim vWidth As Double
 
-        DxLibDLL.DX.GetGraphSize(fHandle, wdth, hght)
-        fW = wdth
-        fH = hght
+        DxLibDLL.DX.GetGraphSize(fHandle, vWidth, vHeight)
+        fW = vWidth
+        fH = vHeight
 
         fShield = 10
         fEnergy = 1000 * 1
@@ -50,18 +50,18 @@ Public Class Player
     Sub Move()
 
         Dim vStick As Integer
-        Dim vAngle As Double = 0
-        Dim vDist As Double = 0
+        Dim vDX As Double = 0
+        Dim vDY As Double = 0
 
         vStick = EStick1(DX.DX_INPUT_KEY_PAD1)
 
 
         '方向キー
-        If vStick And DX.PAD_INPUT_UP Then vDist = -FIGHTER_SPEED
-        If vStick And DX.PAD_INPUT_DOWN Then vDist = FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_UP Then vDY = -FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_DOWN Then vDY = FIGHTER_SPEED
 
-        If vStick And DX.PAD_INPUT_LEFT Then vAngle = -FIGHTER_SPEED
-        If vStick And DX.PAD_INPUT_RIGHT Then vAngle = FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_LEFT Then vDX = -FIGHTER_SPEED
+        If vStick And DX.PAD_INPUT_RIGHT Then vDX = FIGHTER_SPEED
 
 
         ' The comparison vPush3DIR = 0 binds first and gives True (-1, all bits) or False (0). The
@@ -111,8 +111,8 @@ Public Class Player
             If fMuteki <= 0 Then fMuteki = 0
         End If
 
-        fX += vAngle
-        fY += vDist
+        fX += vDX
+        fY += vDY
 
         ' Clamps the ship to the play area, x 160 to 480 and y 0 to 480, after the move.
         If fX < SC_X Then fX = SC_X

@@ -55,7 +55,6 @@ Public Class Shot
         Dim vPxW As Double
         Dim vPxH As Double
         Dim vAngle As Double
-        Dim vDist As Double
 
         Dim vDX As Double
         Dim vDY As Double

@@ -24,32 +24,32 @@ Module ShotModule
         Dim vID As Integer
 
         'The Shot will occur.
-        Dim vX3DIR() As Double = {245, 270, 295}
-        Dim vY3DIR() As Double = {180, 270, 0}
+        Dim vAngle3WAY() As Double = {245, 270, 295}
+        Dim vAngle3DIR() As Double = {180, 270, 0}
 
         Select Case pType
             Case ARM_3WAY
                 For i = 0 To 2
-                    vID = CInt(SearchShotID())
+                    vID = SearchShotID()
                     If vID <> NOT_FIND Then
                         ' All three spread shots start at the ship's top centre. A full array
                         ' simply drops the missing ones.
-                        oShot(vID) = New Shot(SHOT_NORMAL, oPlayer.X + oPlayer.W / 2, oPlayer.Y, vX3DIR(i))
+                        oShot(vID) = New Shot(SHOT_NORMAL, oPlayer.X + oPlayer.W / 2, oPlayer.Y, vAngle3WAY(i))
                     End If
                 Next
 
             Case ARM_LASER
-                vID = CInt(SearchShotID())
+                vID = SearchShotID()
                 ' Offset so that the laser sprite starts above the ship's centre.
                 oShot(vID) = New Shot(SHOT_LASER, oPlayer.X + oPlayer.W / 2 - 12, oPlayer.Y - 160, 270)
 
             Case ARM_3DIR
                 For i = 0 To 2
-                    vID = CInt(SearchShotID())
+                    vID = SearchShotID()
                     If vID <> NOT_FIND Then
                         ' Each direction starts from its own edge: left edge and right edge at
                         ' mid-height, and top centre for the upward shot.
-                        oShot(vID) = New Shot(SHOT_NORMAL, X_3DIR(i), Y_3DIR(i), vY3DIR(i))
+                        oShot(vID) = New Shot(SHOT_NORMAL, X_3DIR(i), Y_3DIR(i), vAngle3DIR(i))
                     End If
                 Next
 
@@ -59,10 +59,9 @@ Module ShotModule
     End Sub
 
     ''' <summary>
-    ''' Has no declared type, so it returns Object, and callers apply CInt. The result is -1 when
-    ''' all 500 slots are taken.
+    ''' Returns NOT_FIND when all 500 slots are taken.
     ''' </summary>
-    Public Function SearchShotID()
+    Public Function SearchShotID() As Integer
 
         Dim vRtn As Integer = NOT_FIND
         For i = 0 To 499
