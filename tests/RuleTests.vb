@@ -4,7 +4,7 @@ Imports DxLibDLL.DX
 Imports Xunit
 
 ''' <summary>
-''' The rules, branches and error paths that the jobs rest on, one class for each part.
+''' The rules, branches and error paths that the game rests on, one class for each part.
 ''' </summary>
 Public Class HitCheckRules
 

@@ -4,13 +4,13 @@ Imports DxLibDLL.DX
 Imports Xunit
 
 ''' <summary>
-''' One test for each job of shared/JOBS.md, through the game's code in the order MainModule.Main
+''' One test for each thing the player does, through the game's code in the order MainModule.Main
 ''' calls it.
 ''' </summary>
-Public Class JobTests
+Public Class GameTests
 
     <Fact>
-    Public Sub Job01_Start_LoadWithoutIniSetsDefaults()
+    Public Sub Start_LoadWithoutIniSetsDefaults()
         IO.File.Delete(IniPath)
         stConfig = New Config With {.Atari = 7, .Windowed = 7}
         Using vForm As New Form1
@@ -23,7 +23,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_Config_OkStoresAndWritesTheSettingsAndTheNextStartReadsThem()
+    Public Sub Config_OkStoresAndWritesTheSettingsAndTheNextStartReadsThem()
         NewGame()
         IO.File.Delete(IniPath)
         Try
@@ -67,7 +67,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_Begin_OpensTheGameWindowAndSpaceStartsFromTheTitle()
+    Public Sub Begin_OpensTheGameWindowAndSpaceStartsFromTheTitle()
         NewGame()
         GlobalInit()
         Try
@@ -82,7 +82,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_Move_ArrowsMoveTheShip4Pixels()
+    Public Sub Move_ArrowsMoveTheShip4Pixels()
         NewGame()
         Hold(Keys.Right, Keys.Up)
         oPlayer.Move()
@@ -91,7 +91,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_Shot_HeldShotFiresTheSpreadEveryFifthFrame()
+    Public Sub Shot_HeldShotFiresTheSpreadEveryFifthFrame()
         NewGame()
         Hold(Keys.Z)
         MoveFrames(4)
@@ -108,7 +108,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_Laser_FullChargeFiresOneLaserAndEmptiesTheEnergy()
+    Public Sub Laser_FullChargeFiresOneLaserAndEmptiesTheEnergy()
         NewGame()
         Assert.Equal(1000, CInt(oPlayer.Energy))
         Hold(Keys.X)
@@ -120,7 +120,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_Bomb_ClearsBulletsAndDestroysTheEnemiesInTheField()
+    Public Sub Bomb_ClearsBulletsAndDestroysTheEnemiesInTheField()
         NewGame()
         oEnemy(0) = New Enemy(0, 200, 100)
         oEnemy(1) = New Enemy(3, 300, 200)
@@ -139,7 +139,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_Enemies_WavesEnterAndEnemiesFireAtTheShip()
+    Public Sub Enemies_WavesEnterAndEnemiesFireAtTheShip()
         NewGame()
         vGameCnt = 200
         EnemyMain()
@@ -164,7 +164,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_Scoring_ShotsDestroyAnEnemyForPointsChargeAndParticles()
+    Public Sub Scoring_ShotsDestroyAnEnemyForPointsChargeAndParticles()
         NewGame()
         Hold(Keys.X)
         oPlayer.Move()
@@ -184,7 +184,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_Damage_HitsCostShieldAndAtZeroTheShipBursts()
+    Public Sub Damage_HitsCostShieldAndAtZeroTheShipBursts()
         NewGame()
         vRate = 8
         oBallet(0) = New Ballet(301, 423)
@@ -202,7 +202,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_Information_IsDrawnBesideTheField()
+    Public Sub Information_IsDrawnBesideTheField()
         NewGame()
         For Each vLine In {Tuple.Create(90, "00000000(x001)"), Tuple.Create(150, " 10"), Tuple.Create(210, "FULL-CHARGE!"), Tuple.Create(270, " 3")}
             EClear()
@@ -218,7 +218,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_StageClear_AddsTheBonusesAndGoesToTheNextPhase()
+    Public Sub StageClear_AddsTheBonusesAndGoesToTheNextPhase()
         NewGame()
         oPlayer.Damage(5)
         vGameCnt = 4000
@@ -235,7 +235,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job13_GameOver_AButtonFadesOutBackToTheTitle()
+    Public Sub GameOver_AButtonFadesOutBackToTheTitle()
         NewGame()
         EInit()
         Try
@@ -247,7 +247,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job14_HitBoxOption_DrawsTheMarkerOnlyWhenChecked()
+    Public Sub HitBoxOption_DrawsTheMarkerOnlyWhenChecked()
         NewGame()
         stConfig.Atari = 1
         EClear()
@@ -260,7 +260,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job15_WindowOption_OpensAWindowOrFullScreen()
+    Public Sub WindowOption_OpensAWindowOrFullScreen()
         NewGame()
         stConfig.Windowed = 0
         GlobalInit()
@@ -281,7 +281,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job16_Quit_EscOrClosingTheWindowEnds()
+    Public Sub Quit_EscOrClosingTheWindowEnds()
         NewGame()
         GlobalInit()
         Try
@@ -297,7 +297,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job17_EasyDxlib_WrappersGiveBackWhatDxLibGives()
+    Public Sub EasyDxlib_WrappersGiveBackWhatDxLibGives()
         NewGame()
         Dim vHandle = ELoad("m\Fighter.bmp")
         Assert.Equal(-1, ELoad("m\none.bmp"))
