@@ -144,7 +144,7 @@ Module ValiableAndConst
     Public Const RATE_CHANGE = 5
 
     ''' <summary>
-    ''' Matches the -1 that the slot search functions return when no slot is free.
+    ''' What the slot search functions return when no slot is free.
     ''' </summary>
     Public Const NOT_FIND = -1
 
